@@ -6,7 +6,7 @@ Imports System.Xml.Serialization
 Class ChatService : Implements IChatService
 
     Public Sub SendMessage(ByVal msg As WseChatLibrary.ChatMessage) Implements WseChatLibrary.IChatService.SendMessage
-        Throw New System.NotImplementedException()
+        Console.WriteLine("{0}: {1}", msg.Username, msg.Message)
     End Sub
 End Class
 

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ChatManagerService.vb" Class="WseChatLibrary.ChatManagerService" %>

@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="ChatService.vb" Class="WseChatLibrary.ChatService" %>

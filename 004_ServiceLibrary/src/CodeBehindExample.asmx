@@ -1,0 +1,1 @@
+<%@ WebService Language="VB" CodeBehind="CodeBehindExample.asmx.vb" Class="ServiceLibrary.MathService" %>
