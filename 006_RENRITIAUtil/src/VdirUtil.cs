@@ -16,9 +16,9 @@ namespace RENRITIA.Util
             string str = System.Reflection.Assembly.GetExecutingAssembly().Location;
 
             // Locate this program in the assembly directory
-            int index = str.LastIndexOf("\\");
-            // Drops the file name, e.g. "C:\app\bin\tool.exe" becomes "C:\app\bin"; this assumes a
-            // backslash appears in the path.
+            int index = str.LastIndexOf(System.IO.Path.DirectorySeparatorChar);
+            // Drops the file name, e.g. "C:\app\bin\tool.exe" becomes "C:\app\bin"; the cut is at the
+            // platform's directory separator.
             str = str.Substring(0, index);
             return str;
         }
