@@ -25,8 +25,18 @@ class StockTransactionService : IStockTransactionService, IStockTransactionCallb
     public void SendTransaction(StockTransaction transaction)
     {
         lock (callbacks)
-            foreach (var callback in callbacks)
-                callback.SendTransaction(transaction);
+            foreach (var callback in callbacks.ToArray())
+            {
+                try
+                {
+                    callback.SendTransaction(transaction);
+                }
+                catch (Exception)
+                {
+                    // The client has gone away.
+                    callbacks.Remove(callback);
+                }
+            }
     }
 
     static void Main()
