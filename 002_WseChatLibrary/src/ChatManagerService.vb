@@ -8,18 +8,24 @@ Public Class ChatManagerService : Implements IChatManagerService
     Shared addresses As New Hashtable
 
     Public Sub Register(ByVal address As String) Implements WseChatLibrary.IChatManagerService.Register
-        addresses.Add(address, address)
+        SyncLock addresses
+            addresses(address) = address
+        End SyncLock
     End Sub
 
     Public Sub Unregister(ByVal address As String) Implements WseChatLibrary.IChatManagerService.Unregister
-        addresses.Remove(address)
+        SyncLock addresses
+            addresses.Remove(address)
+        End SyncLock
     End Sub
 
     Public Function GetAddresses() As System.Collections.Generic.List(Of String) Implements WseChatLibrary.IChatManagerService.GetAddresses
         Dim addresslist As New List(Of String)
-        For Each address As String In addresses.Values
-            addresslist.Add(address)
-        Next
+        SyncLock addresses
+            For Each address As String In addresses.Values
+                addresslist.Add(address)
+            Next
+        End SyncLock
         Return addresslist
     End Function
 End Class

@@ -44,10 +44,10 @@ namespace RENRITIA.Util
             reader.Read();
 
             reader.ReadStartElement("vdirs");
-            // The loop stops at the first node that is not a vdir element, so whitespace or a
-            // comment between entries ends processing early; each entry needs name, parent and
-            // path children in that order.
-            while(reader.Read() && reader.LocalName == "vdir")
+            // Whitespace and comments between entries are skipped; the loop stops at the end of
+            // vdirs or at any other element; each entry needs name, parent and path children in
+            // that order.
+            while(reader.IsStartElement("vdir"))
             {
                 reader.ReadStartElement("vdir");
                 reader.ReadStartElement("name");	
@@ -112,9 +112,8 @@ namespace RENRITIA.Util
                 // A flag of 5 also sets the check-that-file-exists bit, while 1 alone only allows
                 // script execution; the verb list is passed through as written.
                 string scriptMap = string.Format("{0},{1},{2},GET, HEAD, POST", extension, isapi, checkIfFileExists ? 5 : 1);
-                // Index 0 is overwritten, so this replaces the first existing mapping rather than
-                // adding another one.
-                dirVDir.Properties["ScriptMaps"][0] = scriptMap;
+                // Added after the existing mappings.
+                dirVDir.Properties["ScriptMaps"].Add(scriptMap);
                 dirVDir.CommitChanges();
                 dirEntry.CommitChanges();
 

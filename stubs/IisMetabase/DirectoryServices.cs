@@ -159,5 +159,12 @@ namespace System.DirectoryServices
                 values[index].InnerText = value.ToString();
             }
         }
+
+        public int Add(object value)
+        {
+            var index = Values().Count;
+            this[index] = value;
+            return index;
+        }
     }
 }

@@ -53,14 +53,15 @@ public class VdirTests : IDisposable
     }
 
     [Fact]
-    public void CreateScriptMapEntryReplacesTheFirstMapping()
+    public void CreateScriptMapEntryAddsAfterTheExistingMappings()
     {
         Run("CreateApps.exe");
         Environment.SetEnvironmentVariable("IIS_METABASE", metabase);
         VdirUtil.CreateScriptMapEntry("shop", ".asmx", "isapi.dll", true);
         Assert.Equal(new[] { ".asmx,isapi.dll,5,GET, HEAD, POST" }, Values(Key("W3SVC/1/Root/shop"), "ScriptMaps"));
-        VdirUtil.CreateScriptMapEntry("shop", ".asmx", "isapi.dll", false);
-        Assert.Equal(new[] { ".asmx,isapi.dll,1,GET, HEAD, POST" }, Values(Key("W3SVC/1/Root/shop"), "ScriptMaps"));
+        VdirUtil.CreateScriptMapEntry("shop", ".aspx", "isapi.dll", false);
+        Assert.Equal(new[] { ".asmx,isapi.dll,5,GET, HEAD, POST", ".aspx,isapi.dll,1,GET, HEAD, POST" },
+            Values(Key("W3SVC/1/Root/shop"), "ScriptMaps"));
     }
 
     public void Dispose()

@@ -27,10 +27,11 @@ Public Class WebServiceTests
     End Sub
 
     <Fact>
-    Public Sub ChatManagerServiceRefusesAnAddressRegisteredTwice()
+    Public Sub ChatManagerServiceKeepsAnAddressRegisteredTwiceOnce()
         Dim service As New WseChatLibrary.ChatManagerService()
         service.Register("http://localhost/twice")
-        Assert.Throws(Of ArgumentException)(Sub() service.Register("http://localhost/twice"))
+        service.Register("http://localhost/twice")
+        Assert.Single(service.GetAddresses(), "http://localhost/twice")
     End Sub
 
     <Fact>
