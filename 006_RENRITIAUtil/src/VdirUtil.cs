@@ -142,7 +142,7 @@ namespace RENRITIA.Util
                 // Create virtual directory
                 DirectoryEntry dirVDir = dirEntry.Children.Add(appName,"IIsWebVirtualDir"); 
 
-                // Create as a pplication in a separate memory space
+                // Create as an application in a separate memory space
                 dirVDir.Invoke("AppCreate", true); 
 
                 // Set properties
